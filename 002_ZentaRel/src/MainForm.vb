@@ -58,6 +58,7 @@ Public Partial Class MainForm
 		Me.InitializeComponent()
 		' guest svc
 		smgr = New depoGuestService.DepoGuestAPIService()
+		If ConfigurationManager.AppSettings("depoGuestUrl") IsNot Nothing Then smgr.Url = ConfigurationManager.AppSettings("depoGuestUrl")
 		' create history buffer
 		ldHistBuf = New List(Of Byte)()
 		' dummy handler
@@ -634,8 +635,9 @@ Public Partial Class MainForm
 		Me.memLastUser = comForm.memorizeRemote
 		If tstr.Length > 0 And Not(tstr = Me.myComPort) Then
 			stopComPort()
-			' The port reopens on a pool thread 1 s after it is closed. It restarts only when
-			' a non-empty choice differs from myComPort.
+			Me.myComPort = tstr
+			' The chosen port opens on a pool thread 1 s after the old one is closed. It
+			' restarts only when a non-empty choice differs from myComPort.
 			Me.portTimer = New Threading.Timer(AddressOf delayedConnect, Nothing,1000,-1)
 		End If
 	End Sub
