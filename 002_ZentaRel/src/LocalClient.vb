@@ -152,6 +152,7 @@ Public Class LocalClient
 						index = Array.IndexOf(incomingData, k)
 						index = index + 1
 						Array.Copy(incomingData,index,adat,0,steno-index)
+						Array.Resize(adat,steno-index)
 					Else
 						Array.Copy(incomingData,adat,steno)
 					End If

@@ -56,7 +56,6 @@ Public Class ComPortTests
 			Assert.StartsWith("ZentaRel: Error connecting to COM9", TakeMessage())
 			Assert.False(form.comm.IsOpen)
 		Finally
-			SetSetting("comport", "COM5")
 			StopMainForm(form)
 		End Try
 	End Sub

@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.IO
 Imports System.Threading
 
@@ -32,21 +31,6 @@ Public Module Ui
 	''' <summary>Runs the work on the UI thread without waiting, as a click does.</summary>
 	Public Sub Later(work As Action)
 		OnUi(Function() uiControl).BeginInvoke(work)
-	End Sub
-
-	''' <summary>Creates MainForm and shows it, which loads it and opens its port.</summary>
-	Public Function StartMainForm() As MainForm
-		Dim form As MainForm = OnUi(Function() New MainForm())
-		Later(Sub() form.Show())
-		Return form
-	End Function
-
-	Public Sub StopMainForm(form As MainForm)
-		OnUi(Function()
-			form.comm.Close()
-			form.Close()
-			Return True
-		End Function)
 	End Sub
 
 	Public Function Find(Of T As Control)(form As Control, name As String) As T
@@ -96,13 +80,6 @@ Public Module Ui
 			Return True
 		End Function)
 		Later(Sub() Find(Of Button)(dialog, button).PerformClick())
-	End Sub
-
-	Public Sub SetSetting(key As String, value As String)
-		Dim config As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
-		config.AppSettings.Settings(key).Value = value
-		config.Save(ConfigurationSaveMode.Minimal)
-		ConfigurationManager.RefreshSection("appSettings")
 	End Sub
 
 	''' <summary>Everything read so far at the peer end of the port, which stays open.</summary>
