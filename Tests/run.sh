@@ -8,7 +8,8 @@ cd "$(dirname "$0")/.."
 dotnet build Backend.sln -nologo -v q
 tools=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472)
 export MONO_IOMAP=all
-exec unshare -n bash -e -c '
+exec unshare -n -m bash -e -c '
+mount -t sysfs sysfs /sys
 ip link set lo up
 ip link add eth0 type veth peer name wireless0
 ip addr add 10.77.0.1/24 dev eth0

@@ -140,9 +140,9 @@ Public Class LocalServer
             Try
                 clientSocket = serverSocket.AcceptTcpClient()
                 tmpClient = New ClientHandle(clientSocket, Me)
-                tmpClient.startClient(clientCount.ToString)
-
                 AddHandler tmpClient.clientStatus, AddressOf Me.clientStatusHandler
+
+                tmpClient.startClient(clientCount.ToString)
 
                 clientList.Add(tmpClient)
             Catch ex As Exception

@@ -71,7 +71,7 @@ Public Module Ui
 		Return title & ": " & CStr(text)
 	End Function
 
-	''' <summary>Fills the text boxes of a dialog, then clicks its button.</summary>
+	''' <summary>Fills the text boxes of a dialog, then clicks its button, if one is named.</summary>
 	Public Sub Answer(dialog As Form, button As String, ParamArray fields As String())
 		OnUi(Function()
 			For i As Integer = 0 To fields.Length - 2 Step 2
@@ -79,7 +79,7 @@ Public Module Ui
 			Next
 			Return True
 		End Function)
-		Later(Sub() Find(Of Button)(dialog, button).PerformClick())
+		If button IsNot Nothing Then Later(Sub() Find(Of Button)(dialog, button).PerformClick())
 	End Sub
 
 	''' <summary>Everything read so far at the peer end of the port, which stays open.</summary>
