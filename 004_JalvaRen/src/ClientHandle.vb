@@ -126,38 +126,42 @@ Public Class ClientHandle
             Exit Sub
         End Try
 
-        If hBuffer.Count > 0 Then
-            buffSize = 1024
-            Try
-                While hBuffer.Count > 0
-                    If buffSize > hBuffer.Count Then buffSize = hBuffer.Count
-                    Dim data As Byte() = hBuffer.GetRange(0, buffSize).ToArray()
-                    nStream.Write(data, 0, data.Length)
-                    nStream.Flush()
-                    Thread.Sleep(50)
-                    hBuffer.RemoveRange(0, buffSize)
-                    buffSize = 1024
-                End While
-            Catch ex As Exception
-            End Try
-        End If
-        nStream.Write(ender, 0, 2)
-        loading = False
+        SyncLock hBuffer
+            If hBuffer.Count > 0 Then
+                buffSize = 1024
+                Try
+                    While hBuffer.Count > 0
+                        If buffSize > hBuffer.Count Then buffSize = hBuffer.Count
+                        Dim data As Byte() = hBuffer.GetRange(0, buffSize).ToArray()
+                        nStream.Write(data, 0, data.Length)
+                        nStream.Flush()
+                        Thread.Sleep(50)
+                        hBuffer.RemoveRange(0, buffSize)
+                        buffSize = 1024
+                    End While
+                Catch ex As Exception
+                End Try
+            End If
+            nStream.Write(ender, 0, 2)
+            loading = False
+        End SyncLock
     End Sub
 
     Public Sub receiveData(data() As Byte)
         If Not clientAuth Then Exit Sub
-        If loading Then
-            hBuffer.AddRange(data)
-            Exit Sub
-        Else
-            Try
-                nStream.Write(data, 0, data.Length)
-                nStream.Flush()
-            Catch ex As Exception
-                stopClient()
-            End Try
-        End If
+        SyncLock hBuffer
+            If loading Then
+                hBuffer.AddRange(data)
+                Exit Sub
+            Else
+                Try
+                    nStream.Write(data, 0, data.Length)
+                    nStream.Flush()
+                Catch ex As Exception
+                    stopClient()
+                End Try
+            End If
+        End SyncLock
     End Sub
 
     Private Sub doChat()

@@ -12,6 +12,9 @@ Public Module Ui
 	Public Function OnUi(Of T)(work As Func(Of T)) As T
 		SyncLock peers
 			If uiControl Is Nothing Then
+				' Under Mono a message box shown on a pool thread (startComPort on its timer) leaves a
+				' forms context there, and the web service calls that later run on that thread hang.
+				WindowsFormsSynchronizationContext.AutoInstall = False
 				Dim ready As New ManualResetEvent(False)
 				Dim loopThread As New Thread(Sub()
 					uiControl = New Control()
@@ -109,6 +112,7 @@ Public Module Ui
 	''' <summary>Waits until the peer has read the bytes, and takes all it read.</summary>
 	Public Function TakePeer(port As String, expected As Byte(), Optional timeoutMs As Integer = 10000) As Byte()
 		Dim got As List(Of Byte) = Peer(port)
+		If expected.Length = 0 Then Thread.Sleep(timeoutMs)
 		WaitFor(Function()
 			SyncLock got
 				Return got.Count >= expected.Length
