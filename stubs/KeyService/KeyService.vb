@@ -1,3 +1,4 @@
+' Stand-in for the depo key service: see the summary on the module below.
 Imports System.IO
 Imports System.Net
 Imports System.Security

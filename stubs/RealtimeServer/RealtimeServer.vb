@@ -1,3 +1,4 @@
+' Stand-in for the realtime server: see the summary on the module below.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
