@@ -58,7 +58,7 @@ Public Partial Class MainForm
 		Me.InitializeComponent()
 		' guest svc
 		smgr = New depoGuestService.DepoGuestAPIService()
-		If ConfigurationManager.AppSettings("depoGuestUrl") IsNot Nothing Then smgr.Url = ConfigurationManager.AppSettings("depoGuestUrl")
+		smgr.Url = ConfigurationManager.AppSettings("depoGuestUrl")
 		' create history buffer
 		ldHistBuf = New List(Of Byte)()
 		' dummy handler

@@ -66,6 +66,17 @@ Public Class ComPortTests
 	End Sub
 
 	<Fact>
+	Public Sub AboutShowsTheVersionAndExitCloses()
+		Dim form As MainForm = StartMainForm()
+		Later(Sub() form.AboutToolStripMenuItemClick(Nothing, EventArgs.Empty))
+		Assert.Matches("^ZentaRel: .+ \d+\.\d+\.\d+", TakeMessage())
+		Assert.True(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "docs", "index.html")))
+		Later(Sub() form.ExitToolStripMenuItemClick(Nothing, EventArgs.Empty))
+		Assert.True(WaitFor(Function() form.IsDisposed))
+		form.comm.Close()
+	End Sub
+
+	<Fact>
 	Public Sub StatusLogToggles()
 		Dim form As MainForm = StartMainForm()
 		Try

@@ -25,8 +25,16 @@ Public Class RemoteTests
 		realtime.StandardInput.BaseStream.Flush()
 	End Sub
 
+	Private ReadOnly clickDone As New Threading.ManualResetEvent(True)
+
+	''' <summary>Clicks Remote once the last click has returned, as a user does, and answers.</summary>
 	Private Sub ConnectRemote(name As String, key As String)
-		Later(Sub() form.Btn_remoteClick(Nothing, EventArgs.Empty))
+		Assert.True(clickDone.WaitOne(10000))
+		clickDone.Reset()
+		Later(Sub()
+			form.Btn_remoteClick(Nothing, EventArgs.Empty)
+			clickDone.Set()
+		End Sub)
 		Answer(WaitForm(Function(f) TypeOf f Is LDRemoteForm), "btn_submit", "txt_username", name, "txt_depokey", key)
 	End Sub
 
