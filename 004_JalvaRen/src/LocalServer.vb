@@ -144,7 +144,9 @@ Public Class LocalServer
 
                 tmpClient.startClient(clientCount.ToString)
 
-                clientList.Add(tmpClient)
+                SyncLock clientList
+                    clientList.Add(tmpClient)
+                End SyncLock
             Catch ex As Exception
                 servStop()
                 RaiseEvent localServConnected(False)
@@ -157,7 +159,7 @@ Public Class LocalServer
         Try
             If Not serverSocket Is Nothing Then
                 If clientList.Count > 0 Then
-                    For Each c As JalvaRen.ClientHandle In clientList
+                    For Each c As JalvaRen.ClientHandle In clientsNow()
                         c.stopClient()
                     Next
                 End If
@@ -175,7 +177,7 @@ Public Class LocalServer
         Do While running
             rmvList = New List(Of JalvaRen.ClientHandle)
             If clientList.Count > 0 Then
-                For Each c As JalvaRen.ClientHandle In clientList
+                For Each c As JalvaRen.ClientHandle In clientsNow()
                     Try
                         If c.connected = False Then
                             rmvList.Add(c)
@@ -186,9 +188,11 @@ Public Class LocalServer
                 Next
             End If
 
-            For Each r As JalvaRen.ClientHandle In rmvList
-                clientList.Remove(r)
-            Next
+            SyncLock clientList
+                For Each r As JalvaRen.ClientHandle In rmvList
+                    clientList.Remove(r)
+                Next
+            End SyncLock
 
             If sendCounts = True Then
                 sendCounts = False
@@ -207,7 +211,7 @@ Public Class LocalServer
     End Sub
 
     Private Sub histLoader()
-        For Each c As JalvaRen.ClientHandle In clientList
+        For Each c As JalvaRen.ClientHandle In clientsNow()
             Try
                 If c.connected And c.hasLatest = False Then
                     c.loadHistory(hstBuf.ToArray())
@@ -221,7 +225,7 @@ Public Class LocalServer
     Public Sub distrib(stuff() As Byte)
         Dim enc() As Byte = bitFiddler_enc(stuff)
 
-        For Each c As JalvaRen.ClientHandle In clientList
+        For Each c As JalvaRen.ClientHandle In clientsNow()
             Try
                 If c.connected And c.hasLatest Then
                     c.receiveData(enc)
@@ -240,7 +244,7 @@ Public Class LocalServer
         Dim rst As String = "[ReSeT]"
         Dim enc() As Byte = System.Text.Encoding.ASCII.GetBytes(rst)
 
-        For Each c As JalvaRen.ClientHandle In clientList
+        For Each c As JalvaRen.ClientHandle In clientsNow()
             If c.connected Then
                 c.receiveData(enc)
                 c.resetSteno()
@@ -267,6 +271,13 @@ Public Class LocalServer
         policyxml = policyRead.ReadToEnd()
         policyRead.Close()
     End Sub
+
+    ''' <summary>The clients as they are now: the accepting thread adds to the list while others go through it.</summary>
+    Private Function clientsNow() As JalvaRen.ClientHandle()
+        SyncLock clientList
+            Return clientList.ToArray()
+        End SyncLock
+    End Function
 
     Private Function getLocalIP() As IPAddress
         Dim strHostName As String
