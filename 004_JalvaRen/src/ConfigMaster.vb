@@ -89,14 +89,16 @@ Public Class ConfigMaster
             End If
         Next
 
-        _autoconnect = Convert.ToInt32(ConfigurationManager.AppSettings.Item("autoconnect"))
-        _comport = ConfigurationManager.AppSettings.Item("comport")
-        _vportPref = Convert.ToInt32(ConfigurationManager.AppSettings.Item("vportPref"))
-        _protocol = ConfigurationManager.AppSettings.Item("protocol")
-        _logsession = Convert.ToInt32(ConfigurationManager.AppSettings.Item("logsession"))
-        _notifydcon = Convert.ToInt32(ConfigurationManager.AppSettings.Item("notifydcon"))
-        _notifytime = Convert.ToInt32(ConfigurationManager.AppSettings.Item("notifytime"))
-        _license = ConfigurationManager.AppSettings.Item("license")
+        Dim cfgapp As KeyValueConfigurationCollection = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).AppSettings.Settings
+
+        _autoconnect = Convert.ToInt32(cfgapp.Item("autoconnect")?.Value)
+        _comport = cfgapp.Item("comport")?.Value
+        _vportPref = Convert.ToInt32(cfgapp.Item("vportPref")?.Value)
+        _protocol = cfgapp.Item("protocol")?.Value
+        _logsession = Convert.ToInt32(cfgapp.Item("logsession")?.Value)
+        _notifydcon = Convert.ToInt32(cfgapp.Item("notifydcon")?.Value)
+        _notifytime = Convert.ToInt32(cfgapp.Item("notifytime")?.Value)
+        _license = cfgapp.Item("license")?.Value
     End Sub
 
     Public Shared Function GetConfig() As ConfigMaster

@@ -8,12 +8,15 @@ Public Class JalvaRenTests
 		Dim saved As Func(Of String, String) = Function(key) ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).AppSettings.Settings(key).Value
 		Assert.Equal("Caseview", saved("protocol"))
 		Assert.Equal("21", saved("vportPref"))
+		Assert.Equal("Caseview", config.protocol)
+		Assert.Equal(21, config.vportPref)
 		Assert.Same(config, ConfigMaster.GetConfig())
 		config.protocol = "Eclipse"
 		config.vportPref = 7
 		config.commit()
 		Assert.Equal("Eclipse", saved("protocol"))
 		Assert.Equal("7", saved("vportPref"))
+		Assert.Equal("1", saved("notifydcon"))
 	End Sub
 
 	''' <summary>Shows the dialog as a caller does; gives the dialog, and later its licence.</summary>
