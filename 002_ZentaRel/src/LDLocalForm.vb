@@ -54,6 +54,8 @@ Public Partial Class LDLocalForm
 	Public Sub LocalFormLoad(sender As Object, e As EventArgs)
 		txt_localaddr.Text=localIP
 		txt_localpass.Text=localPass
+		' Only Connect gives an address: closing the dialog otherwise gives none.
+		localIP=""
 	End Sub
 
 	''' <summary>

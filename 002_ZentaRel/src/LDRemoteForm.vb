@@ -54,5 +54,7 @@ Public Class LDRemoteForm
 	Public Sub onFormLoad(sender As Object, e As EventArgs)
 		txt_username.Text=uname
 		txt_depokey.Text=ldkey
+		' Only Submit gives a name: closing the dialog otherwise gives none.
+		uname=""
 	End Sub
 End Class

@@ -470,6 +470,7 @@ Public Partial Class MainForm
 		Dim ldRawResponse As New Responder(Of String)(AddressOf ldRawHistory, AddressOf ldRawError)
 		' Asks for the stored raw history. Its reply ends the buffering of live data in
 		' ldRawHistory.
+		Me.ldLoading = true
 		Me.nc.Call("getRawB64", ldRawResponse)
 		Return
 	End Sub

@@ -1,5 +1,6 @@
 Imports System.Configuration
 Imports System.Text
+Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' Z4 and Z5 for a remote link, J6: the Remote button checks the key with the key service and
@@ -67,6 +68,56 @@ Public Class RemoteTests
 		Later(Sub() form.Btn_disconnectClick(Nothing, EventArgs.Empty))
 		Assert.True(WaitFor(Function() TextOf(form, "lbl_depocnxn") = "Not connected"))
 		Assert.True(OnUi(Function() Find(Of Button)(form, "btn_remote").Enabled))
+	End Sub
+
+	''' <summary>
+	''' Answers two connects in place of the realtime server, each time sending live text just
+	''' before the answer to getRawB64 ("history" and a line end, base64).
+	''' </summary>
+	Private Sub ServeLiveBeforeHistory(listener As Net.Sockets.TcpListener)
+		For connects As Integer = 1 To 2
+			Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient()
+				Dim reader As New IO.StreamReader(client.GetStream())
+				Dim writer As New IO.StreamWriter(client.GetStream()) With {.AutoFlush = True}
+				reader.ReadLine()
+				writer.WriteLine("{""kind"":""status"",""info"":{""level"":""status"",""code"":""NetConnection.Connect.Success""}}")
+				Dim line As String = reader.ReadLine()
+				While line IsNot Nothing
+					Dim request As Match = Regex.Match(line, """id"":(\d+),""method"":""(\w+)""")
+					Dim value As String = "null"
+					If request.Groups(2).Value = "getRawB64" Then
+						writer.WriteLine("{""kind"":""call"",""method"":""receiveRawSteno"",""args"":[""live\r\n""]}")
+						value = """aGlzdG9yeQ0K"""
+					End If
+					writer.WriteLine("{""kind"":""result"",""id"":" & request.Groups(1).Value & ",""value"":" & value & "}")
+					line = reader.ReadLine()
+				End While
+			End Using
+		Next
+	End Sub
+
+	<Fact>
+	Public Sub ConnectingAgainGetsTheHistoryBeforeLiveText()
+		realtime.Kill()
+		realtime.WaitForExit()
+		Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 19350)
+		listener.Start()
+		Dim server As New Threading.Thread(Sub() ServeLiveBeforeHistory(listener))
+		server.IsBackground = True
+		server.Start()
+		WaitFor(Function() form.comm.IsOpen)
+		TakePeer("COM5", {}, 200)
+		Try
+			For connects As Integer = 1 To 2
+				ConnectRemote("Pat", "KEY42")
+				Assert.True(WaitFor(Function() TextOf(form, "lbl_depocnxn") = "Connected to remote deposition."))
+				Assert.Equal(Encoding.ASCII.GetBytes("history" & vbCrLf & "live" & vbCrLf), TakePeer("COM5", New Byte(14) {}))
+				Later(Sub() form.Btn_disconnectClick(Nothing, EventArgs.Empty))
+				Assert.True(WaitFor(Function() TextOf(form, "lbl_depocnxn") = "Not connected"))
+			Next
+		Finally
+			listener.Stop()
+		End Try
 	End Sub
 
 	<Fact>
