@@ -140,9 +140,14 @@ Public Class ClientHandle
                         buffSize = 1024
                     End While
                 Catch ex As Exception
+                    gotClient = False
                 End Try
             End If
-            nStream.Write(ender, 0, 2)
+            Try
+                If gotClient Then nStream.Write(ender, 0, 2)
+            Catch ex As Exception
+                gotClient = False
+            End Try
             loading = False
         End SyncLock
     End Sub
@@ -265,7 +270,7 @@ Public Class ClientHandle
     Public Function uniqid() As String
         Dim sVal As String
         Dim iVal As Integer
-        sVal = DateTime.Now.ToString()
+        sVal = Guid.NewGuid().ToString()
 
         iVal = sVal.GetHashCode()
         uniqid = iVal.ToString("x")

@@ -111,6 +111,11 @@ Public Class ConfigMaster
         Dim bstcfg As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
         Dim bstapp As KeyValueConfigurationCollection = bstcfg.AppSettings.Settings
 
+        'A key that could not be added when the config was loaded is added now.
+        For Each k As String In {"autoconnect", "comport", "vportPref", "protocol", "logsession", "notifydcon", "notifytime", "license"}
+            If bstapp.Item(k) Is Nothing Then bstapp.Add(k, "")
+        Next
+
         bstapp.Item("autoconnect").Value = _autoconnect.ToString
         bstapp.Item("comport").Value = _comport
 
@@ -118,12 +123,13 @@ Public Class ConfigMaster
         bstapp.Item("protocol").Value = _protocol
         bstapp.Item("logsession").Value = _logsession.ToString
         bstapp.Item("notifydcon").Value = _notifydcon.ToString
+        bstapp.Item("notifytime").Value = _notifytime.ToString
         bstapp.Item("license").Value = _license
 
         Try
             bstcfg.Save()
         Catch caught As Exception
-
+            Throw
         End Try
     End Sub
 

@@ -211,35 +211,42 @@ Public Class LocalServer
     End Sub
 
     Private Sub histLoader()
-        For Each c As JalvaRen.ClientHandle In clientsNow()
-            Try
-                If c.connected And c.hasLatest = False Then
-                    c.loadHistory(hstBuf.ToArray())
-                End If
-            Catch ex As Exception
+        SyncLock hstBuf
+            For Each c As JalvaRen.ClientHandle In clientsNow()
+                Try
+                    If c.connected And c.hasLatest = False Then
+                        c.loadHistory(hstBuf.ToArray())
+                    End If
+                Catch ex As Exception
 
-            End Try
-        Next
+                End Try
+            Next
+        End SyncLock
     End Sub
 
     Public Sub distrib(stuff() As Byte)
         Dim enc() As Byte = bitFiddler_enc(stuff)
 
-        For Each c As JalvaRen.ClientHandle In clientsNow()
-            Try
-                If c.connected And c.hasLatest Then
-                    c.receiveData(enc)
-                End If
-            Catch ex As Exception
+        'Locked from the clients' check to the history's growth: a client that loads the history meanwhile gets each byte once.
+        SyncLock hstBuf
+            For Each c As JalvaRen.ClientHandle In clientsNow()
+                Try
+                    If c.connected And c.hasLatest Then
+                        c.receiveData(enc)
+                    End If
+                Catch ex As Exception
 
-            End Try
-        Next
+                End Try
+            Next
 
-        hstBuf.AddRange(enc)
+            hstBuf.AddRange(enc)
+        End SyncLock
     End Sub
 
     Public Sub clearText()
-        hstBuf.Clear()
+        SyncLock hstBuf
+            hstBuf.Clear()
+        End SyncLock
         initStenoID()
         Dim rst As String = "[ReSeT]"
         Dim enc() As Byte = System.Text.Encoding.ASCII.GetBytes(rst)

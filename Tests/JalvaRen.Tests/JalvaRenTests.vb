@@ -13,9 +13,11 @@ Public Class JalvaRenTests
 		Assert.Same(config, ConfigMaster.GetConfig())
 		config.protocol = "Eclipse"
 		config.vportPref = 7
+		config.notifytime = 9
 		config.commit()
 		Assert.Equal("Eclipse", saved("protocol"))
 		Assert.Equal("7", saved("vportPref"))
+		Assert.Equal("9", saved("notifytime"))
 		Assert.Equal("1", saved("notifydcon"))
 	End Sub
 

@@ -67,6 +67,24 @@ Public Class LocalServerTests
 	End Sub
 
 	<Fact>
+	Public Sub ClientLeavingWhileLiveTextWaitsIsDropped()
+		Dim server As LocalServer = StartServer(8283, New List(Of String))
+		Try
+			server.distrib(Encoding.ASCII.GetBytes("hist"))
+			Using client As TcpClient = Connect(server, 8283, "pass_pw<MARKUP_1>")
+				client.LingerState = New LingerOption(True, 0)
+				Assert.EndsWith("<Caseview>hist", Receive(client, server.stenoSessionID.Length + 14))
+				Assert.Equal(1, server.connections)
+				' sent while the history is still going out, so it waits for the end mark
+				server.distrib(Encoding.ASCII.GetBytes(New String("x"c, 8192)))
+			End Using
+			Assert.True(WaitFor(Function() server.connections = 0))
+		Finally
+			server.servStop()
+		End Try
+	End Sub
+
+	<Fact>
 	Public Sub PlainClientGetsFixedHeaderWrongPasswordAndPolicyRequestAreAnsweredAndDropped()
 		Dim server As LocalServer = StartServer(8282, New List(Of String))
 		Try
