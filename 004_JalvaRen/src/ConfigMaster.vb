@@ -11,6 +11,7 @@ Public Class ConfigMaster
     Private _license As String = ""
     Private _notifydcon As Integer = 0
     Private _notifytime As Integer = 5
+    Private Shared ReadOnly setArray As String() = {"autoconnect", "comport", "vportPref", "protocol", "logsession", "notifydcon", "notifytime", "license"}
 
 
     Public Property autoconnect As Integer
@@ -79,7 +80,6 @@ Public Class ConfigMaster
     End Property
 
     Protected Sub New()
-        Dim setArray As String() = {"autoconnect", "comport", "vportPref", "protocol", "logsession", "notifydcon", "notifytime", "license"}
         Dim defaults As String() = {"0", "Virtual", "21", "Caseview", "0", "1", "5", ""}
         Dim chkLoad As Integer() = {1, 0, 1, 0, 1, 1, 1, 0}
 
@@ -112,7 +112,7 @@ Public Class ConfigMaster
         Dim bstapp As KeyValueConfigurationCollection = bstcfg.AppSettings.Settings
 
         'A key that could not be added when the config was loaded is added now.
-        For Each k As String In {"autoconnect", "comport", "vportPref", "protocol", "logsession", "notifydcon", "notifytime", "license"}
+        For Each k As String In setArray
             If bstapp.Item(k) Is Nothing Then bstapp.Add(k, "")
         Next
 
