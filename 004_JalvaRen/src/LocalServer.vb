@@ -18,7 +18,6 @@ Public Class LocalServer
     Private clientList As List(Of JalvaRen.ClientHandle)
     Private hstBuf As List(Of Byte)
 
-    'Newly added for FL8913
     Private myIP As String
     Private myIPAddress As IPAddress
     Private sendCounts As Boolean = False
@@ -29,7 +28,6 @@ Public Class LocalServer
     Private lcNetExport As String
     Private stenoType As String
     Private stenoID As String
-    'Newly added for FL8913
 
     Public Property password() As String
         Get
@@ -271,9 +269,7 @@ Public Class LocalServer
     End Sub
 
     Private Sub loadPolicy()
-        'Newly added for FL8913
         Dim polFile As String = My.Application.Info.DirectoryPath & "\socketpolicy.xml"
-        'Newly added for FL8913
         Dim policyRead As IO.StreamReader = New IO.StreamReader(polFile)
         policyxml = policyRead.ReadToEnd()
         policyRead.Close()
@@ -333,15 +329,13 @@ Public Class LocalServer
     End Function
 
     Private Sub initStenoID()
-        'Newly added for FL8913
         Dim stid As String = "lc_" & Date.Now.ToString.GetHashCode().ToString("x")
         Dim loginString As String = lcNetPass & ":" & lcNetExport
         stenoID = stid & ":" & md5hash(loginString) & ":" & Assembly.GetExecutingAssembly().GetName().Version.ToString
-        'Newly added for FL8913
     End Sub
 
     Private Function md5hash(ByVal encodeThis As String) As String
-        'This is for FL8913 to replace information in steno ID with hash codes
+        'The steno ID carries a hash of the password and export code, not the values themselves.
 
         Dim encMe As Byte() = System.Text.Encoding.ASCII.GetBytes(encodeThis)
 

@@ -1,7 +1,7 @@
 using FluorineFx.Configuration;
 using Xunit;
 
-/// <summary>F1: every caller gets the one shared settings object.</summary>
+/// <summary>Every caller gets the one shared settings object.</summary>
 public class FxConfigurationTests
 {
     [Fact]

@@ -1,6 +1,6 @@
 Imports System.Configuration
 
-''' <summary>J2 to J5: settings, licence dialog, network selector, tracker.</summary>
+''' <summary>Settings, licence dialog, network selector, tracker.</summary>
 Public Class JalvaRenTests
 	<Fact>
 	Public Sub ConfigMasterAddsMissingKeysWithDefaultsAndCommitSaves()

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Net.Sockets
 Imports System.Text
 
-''' <summary>J1: what LocalServer sends its clients.</summary>
+''' <summary>What LocalServer sends its clients.</summary>
 Public Class LocalServerTests
 	Private Shared Function Receive(client As TcpClient, count As Integer) As String
 		Dim got As New List(Of Byte)

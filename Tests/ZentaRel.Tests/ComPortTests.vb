@@ -1,5 +1,5 @@
 ''' <summary>
-''' Z1, Z2, Z6, Z7: the COM port that MainForm opens at start and moves on Preferences, and what
+''' The COM port that MainForm opens at start and moves on Preferences, and what
 ''' it writes there.
 ''' </summary>
 <Collection("ZentaRel")>

@@ -2,7 +2,7 @@ Imports System.Configuration
 Imports System.Text
 
 ''' <summary>
-''' Z3 and Z5: the Local button connects LocalClient to a JalvaRen LocalServer, whose text
+''' The Local button connects LocalClient to a JalvaRen LocalServer, whose text
 ''' reaches the port decoded.
 ''' </summary>
 <Collection("ZentaRel")>

@@ -3,7 +3,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Z4 and Z5 for a remote link, J6: the Remote button checks the key with the key service and
+''' The Remote button checks the key with the key service and
 ''' connects through FluorineFx to the realtime server, both stand-ins run here.
 ''' </summary>
 <Collection("ZentaRel")>
