@@ -7,8 +7,7 @@ Public Class MTResponder
 
         ' A null result is ignored, and a non-null one is only turned into text.
         If svcall.Result IsNot Nothing Then
-            Dim test As Object = svcall.Result
-            Dim riscov As String = test.ToString
+            svcall.Result.ToString()
         End If
 
 

@@ -8,7 +8,7 @@ Public Class NetSelector
 
     Private metricWls As Integer
     Private metricEth As Integer
-    Private inetAloha As New MMInetInteropDll.MMInetInternet
+    Private inetMetrics As New MMInetInteropDll.MMInetInternet
 
     Private b_HasChange As Boolean
     Private b_Usable As Boolean
@@ -26,7 +26,7 @@ Public Class NetSelector
     Public Sub New()
         b_Usable = False
         b_HasChange = False
-        startMagic()
+        checkInterfaces()
     End Sub
 
     ''' <summary>
@@ -36,11 +36,11 @@ Public Class NetSelector
         If b_Usable Then
             Return True
         End If
-        startMagic()
+        checkInterfaces()
         Return b_Usable
     End Function
 
-    Private Sub startMagic()
+    Private Sub checkInterfaces()
         Dim nics As NetworkInterface() = NetworkInterface.GetAllNetworkInterfaces()
 
         Dim hasWIFI As Boolean = False
@@ -77,7 +77,7 @@ Public Class NetSelector
         If hasWIFI And hasETH Then
             b_Usable = True
             ' Defaults are copied right after this call so backToNormal can restore them.
-            Dim cosi As Integer = inetAloha.GetDefaultMetricValue(metricEth, metricWls)
+            inetMetrics.GetDefaultMetricValue(metricEth, metricWls)
             defMetricEth = metricEth
             defMetricWls = metricWls
         End If
@@ -87,9 +87,9 @@ Public Class NetSelector
         Dim resAdd As Integer
         Dim bRes As Boolean = False
         If useWireless Then
-            resAdd = inetAloha.SetWireLessInternet()
+            resAdd = inetMetrics.SetWireLessInternet()
         Else
-            resAdd = inetAloha.SetEthernetInternet()
+            resAdd = inetMetrics.SetEthernetInternet()
         End If
 
         ' Results below 1 count as success, and only then does backToNormal restore anything.
@@ -106,10 +106,7 @@ Public Class NetSelector
             Return
         End If
 
-        Dim resDel As Integer = inetAloha.SetDefaultMetricValue(defMetricEth, defMetricWls)
-
-        If resDel > 0 Then
-        End If
+        inetMetrics.SetDefaultMetricValue(defMetricEth, defMetricWls)
     End Sub
 
 End Class
