@@ -11,7 +11,7 @@ Public Class ConfigMaster
     Private _license As String = ""
     Private _notifydcon As Integer = 0
     Private _notifytime As Integer = 5
-    Private Shared ReadOnly setArray As String() = {"autoconnect", "comport", "vportPref", "protocol", "logsession", "notifydcon", "notifytime", "license"}
+    Private Shared ReadOnly settingKeys As String() = {"autoconnect", "comport", "vportPref", "protocol", "logsession", "notifydcon", "notifytime", "license"}
 
 
     Public Property autoconnect As Integer
@@ -81,24 +81,23 @@ Public Class ConfigMaster
 
     Protected Sub New()
         Dim defaults As String() = {"0", "Virtual", "21", "Caseview", "0", "1", "5", ""}
-        Dim chkLoad As Integer() = {1, 0, 1, 0, 1, 1, 1, 0}
 
-        For ctr As Integer = 0 To setArray.Length - 1
-            If ConfigurationManager.AppSettings(setArray(ctr)) Is Nothing Then
-                addSetting(setArray(ctr), defaults(ctr))
+        For ctr As Integer = 0 To settingKeys.Length - 1
+            If ConfigurationManager.AppSettings(settingKeys(ctr)) Is Nothing Then
+                addSetting(settingKeys(ctr), defaults(ctr))
             End If
         Next
 
-        Dim cfgapp As KeyValueConfigurationCollection = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).AppSettings.Settings
+        Dim settings As KeyValueConfigurationCollection = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).AppSettings.Settings
 
-        _autoconnect = Convert.ToInt32(cfgapp.Item("autoconnect")?.Value)
-        _comport = cfgapp.Item("comport")?.Value
-        _vportPref = Convert.ToInt32(cfgapp.Item("vportPref")?.Value)
-        _protocol = cfgapp.Item("protocol")?.Value
-        _logsession = Convert.ToInt32(cfgapp.Item("logsession")?.Value)
-        _notifydcon = Convert.ToInt32(cfgapp.Item("notifydcon")?.Value)
-        _notifytime = Convert.ToInt32(cfgapp.Item("notifytime")?.Value)
-        _license = cfgapp.Item("license")?.Value
+        _autoconnect = Convert.ToInt32(settings.Item("autoconnect")?.Value)
+        _comport = settings.Item("comport")?.Value
+        _vportPref = Convert.ToInt32(settings.Item("vportPref")?.Value)
+        _protocol = settings.Item("protocol")?.Value
+        _logsession = Convert.ToInt32(settings.Item("logsession")?.Value)
+        _notifydcon = Convert.ToInt32(settings.Item("notifydcon")?.Value)
+        _notifytime = Convert.ToInt32(settings.Item("notifytime")?.Value)
+        _license = settings.Item("license")?.Value
     End Sub
 
     Public Shared Function GetConfig() As ConfigMaster
@@ -108,39 +107,35 @@ Public Class ConfigMaster
     End Function
 
     Public Sub commit()
-        Dim bstcfg As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
-        Dim bstapp As KeyValueConfigurationCollection = bstcfg.AppSettings.Settings
+        Dim config As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
+        Dim settings As KeyValueConfigurationCollection = config.AppSettings.Settings
 
         'A key that could not be added when the config was loaded is added now.
-        For Each k As String In setArray
-            If bstapp.Item(k) Is Nothing Then bstapp.Add(k, "")
+        For Each k As String In settingKeys
+            If settings.Item(k) Is Nothing Then settings.Add(k, "")
         Next
 
-        bstapp.Item("autoconnect").Value = _autoconnect.ToString
-        bstapp.Item("comport").Value = _comport
+        settings.Item("autoconnect").Value = _autoconnect.ToString
+        settings.Item("comport").Value = _comport
 
-        bstapp.Item("vportPref").Value = _vportPref.ToString
-        bstapp.Item("protocol").Value = _protocol
-        bstapp.Item("logsession").Value = _logsession.ToString
-        bstapp.Item("notifydcon").Value = _notifydcon.ToString
-        bstapp.Item("notifytime").Value = _notifytime.ToString
-        bstapp.Item("license").Value = _license
+        settings.Item("vportPref").Value = _vportPref.ToString
+        settings.Item("protocol").Value = _protocol
+        settings.Item("logsession").Value = _logsession.ToString
+        settings.Item("notifydcon").Value = _notifydcon.ToString
+        settings.Item("notifytime").Value = _notifytime.ToString
+        settings.Item("license").Value = _license
 
-        Try
-            bstcfg.Save()
-        Catch caught As Exception
-            Throw
-        End Try
+        config.Save()
     End Sub
 
     Private Sub addSetting(k As String, v As String)
         Try
-            Dim bstcfg As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
-            Dim bstapp As KeyValueConfigurationCollection = bstcfg.AppSettings.Settings
+            Dim config As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
+            Dim settings As KeyValueConfigurationCollection = config.AppSettings.Settings
 
-            bstapp.Add(k, v)
-            bstcfg.Save(ConfigurationSaveMode.Modified)
-            ConfigurationManager.RefreshSection(bstcfg.AppSettings.SectionInformation.Name)
+            settings.Add(k, v)
+            config.Save(ConfigurationSaveMode.Modified)
+            ConfigurationManager.RefreshSection(config.AppSettings.SectionInformation.Name)
         Catch caught As Exception
 
         End Try
