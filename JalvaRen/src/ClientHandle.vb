@@ -96,14 +96,14 @@ Public Class ClientHandle
 
     Private Sub notify()
         Dim buffSize As Integer = 1024
-        Dim ender As Byte() = {&H20S, &H8S}
+        Dim ender As Byte() = {&H20, &H8}
 
         Dim unRead As Boolean = False
         Try
             While myHistory.Count > 0
                 If buffSize > myHistory.Count Then buffSize = myHistory.Count
 
-                If Convert.ToInt32(myHistory(buffSize - 1)) > 192 Then
+                If myHistory(buffSize - 1) > 192 Then
                     buffSize += 1
                     unRead = True
                 End If

@@ -343,14 +343,12 @@ Public Class LocalServer
         Dim md5 As New MD5CryptoServiceProvider()
 
         hash = md5.ComputeHash(encMe)
-        Dim res As String
 
         Dim sb As New StringBuilder()
         For Each byt As Byte In hash
             sb.Append(byt.ToString("x2"))
         Next
 
-        res = sb.ToString()
-        Return res
+        Return sb.ToString()
     End Function
 End Class
