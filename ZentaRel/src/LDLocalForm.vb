@@ -75,8 +75,8 @@ Public Partial Class LDLocalForm
 	End Function
 
 	Public Sub LinkLabel1LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
-		If((txt_localpass.PasswordChar.GetHashCode)=0) Then
-			txt_localpass.PasswordChar=Convert.ToChar("*")
+		If txt_localpass.PasswordChar=Chr(0) Then
+			txt_localpass.PasswordChar="*"c
 		Else
 			txt_localpass.PasswordChar=Chr(0)
 		End If

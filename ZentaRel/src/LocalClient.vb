@@ -106,8 +106,7 @@ Public Class LocalClient
 		Dim lctr as Integer = 0
 		Dim incomingData() as Byte=New Byte(Me.clientSocket.ReceiveBufferSize) {}
 		Dim index as Integer = -1
-		Dim k as Byte=Convert.ToByte(62)
-		Dim ichr() as Byte = New Byte(0) {}
+		Dim headerEnd as Byte=AscW(">")
 		Dim myPassInBytes() as Byte = Encoding.UTF8.GetBytes(Me.myPass)
 		Dim datasize As Integer
 		nStream=clientSocket.GetStream()
@@ -146,15 +145,15 @@ Public Class LocalClient
 				datasize=Me.clientSocket.Available
 
 				If(datasize>0) Then
-					Dim steno as Integer = nStream.read(incomingData, 0, datasize)
-					Dim adat() as Byte=New Byte(steno-1) {}
+					Dim bytesRead as Integer = nStream.read(incomingData, 0, datasize)
+					Dim adat() as Byte=New Byte(bytesRead-1) {}
 					If (index < 0) Then
-						index = Array.IndexOf(incomingData, k)
+						index = Array.IndexOf(incomingData, headerEnd)
 						index = index + 1
-						Array.Copy(incomingData,index,adat,0,steno-index)
-						Array.Resize(adat,steno-index)
+						Array.Copy(incomingData,index,adat,0,bytesRead-index)
+						Array.Resize(adat,bytesRead-index)
 					Else
-						Array.Copy(incomingData,adat,steno)
+						Array.Copy(incomingData,adat,bytesRead)
 					End If
 					RaiseEvent gotData(adat)
 				End If

@@ -69,7 +69,7 @@ Public Partial Class MainForm
 		ldClient = New NorvoNorClient()
 		' add event handler for steno data
 		AddHandler ldClient.stenoData, AddressOf ldRawSteno
-		AddHandler ldClient.uuDecData, AddressOf ldB64Steno
+		AddHandler ldClient.b64Data, AddressOf ldB64Steno
 		AddHandler ldClient.LDCInfo, AddressOf ldStringHandler
 		AddHandler ldClient.addedUsers, AddressOf ldUserHandler
 		' create local server client
@@ -574,8 +574,7 @@ Public Partial Class MainForm
     	Dim rgen As System.Random = new System.Random()
     	' Gives a six-digit number from 101010 to 999998, because the upper bound of Next is
     	' exclusive.
-    	Dim sessid As String = "directSession_" & rgen.Next(101010,999999).ToString
-    	Return sessid
+    	Return "directSession_" & rgen.Next(101010,999999).ToString
     End Function
 
 	' clear debug box

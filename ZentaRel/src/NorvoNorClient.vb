@@ -19,7 +19,7 @@ Public Class NorvoNorClient
 	Public Event LDCInfo(Byval message as String)
 	Public Event addedUsers(ByVal names() as String)
 	Public Event stenoData(ByVal data as String)
-	Public Event uuDecData(ByVal data as String)
+	Public Event b64Data(ByVal data as String)
 	Public Sub New()
 	End Sub
 
@@ -100,7 +100,6 @@ Public Class NorvoNorClient
 	End Sub
 
 	Public Sub receiveRawSteno(data as String)
-		Dim msg1 as String="receiveRawSteno"
 		RaiseEvent stenoData(data)
 	End Sub
 
@@ -111,7 +110,7 @@ Public Class NorvoNorClient
 	End Sub
 
 	Public Sub receiveB64Steno(data as String)
-		RaiseEvent uuDecData(data)
+		RaiseEvent b64Data(data)
 	End Sub
 
 	Public Sub receiveRecordingStatus(yn as Boolean)
@@ -187,9 +186,9 @@ Public Class NorvoNorClient
 		Dim al As new List(Of String)
 		Dim name() as String
 		While x < userObj.Length
-			Dim cgid As String = (CType(userObj(x),Dictionary(Of String,Object)))("chatGroupID").ToString
+			Dim cgid As String = userObj(x)("chatGroupID").ToString
 			Dim i As Integer = Convert.ToInt32(cgid)
-			Dim cname As String = (CType(userObj(x),Dictionary(Of String,Object)))("label").ToString
+			Dim cname As String = userObj(x)("label").ToString
 			If (i>0) Then
 				al.Add(cname)
 			End If
